@@ -477,7 +477,7 @@ Public Class _EPANETReaderClass
     ''' + 32 = 852, 852 + 32 = 884.
     ''' </summary>
     <Serializable()>
-    <StructLayout(LayoutKind.Explicit)>
+    <StructLayout(LayoutKind.Sequential)>
     Public Structure EPANET_PrologSectionHeader
         <FieldOffset(0)> Public MagicNumber As Integer
         <FieldOffset(4)> Public Version As Integer

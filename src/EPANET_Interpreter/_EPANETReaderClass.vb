@@ -26,10 +26,12 @@ Public Class _EPANETReaderClass
 	End Structure
 
 	''' <summary>
-	''' Offsets are byte positions, and the last field ends at byte 884. The integer fields are 4
-	''' bytes each and the strings are fixed-length.
+	''' Offsets are byte positions in the file, and the last field ends at byte 884. The integer
+	''' fields are 4 bytes each and the strings are fixed-length. FileGet reads the fields in
+	''' declaration order, so in memory the layout is sequential (a String may not sit at an
+	''' offset that is not pointer-size aligned).
 	''' </summary>
-	<Serializable()> <StructLayout(LayoutKind.Explicit)> _
+	<Serializable()> <StructLayout(LayoutKind.Sequential)> _
 	Public Structure EPANET_PrologSectionHeader
 		<FieldOffset(0)> Dim MagicNumber As Integer 'FORTRAN Integer, 4 Byte
 		<FieldOffset(4)> Dim Version As Integer 'FORTRAN Integer, 4 Byte

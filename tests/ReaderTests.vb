@@ -1,0 +1,68 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports EPANET_Interpreter
+Imports Xunit
+
+Public Class ReaderTests
+
+    <Fact>
+    Public Sub OpeningAResultFileFillsTheHeaderLabels()
+        Dim FileName As String = ResultFile.Write(Path.GetTempFileName())
+        Using MainWindow As New Form1
+            MainWindow.EPANET_Reader.ReadFile(FileName)
+            CallMember(MainWindow, "UpdateEPANETHeaderData", MainWindow.EPANET_Reader)
+            Dim Label = Function(Name As String) CType(GetMember(MainWindow, Name), Label).Text
+            Assert.Equal("20012", Label("lb_EPANETVersion"))
+            Assert.Equal("2", Label("lb_NrOfNodes"))
+            Assert.Equal("1", Label("lb_NrOfPipes"))
+            Assert.Equal("1", Label("lb_NrOfPumps"))
+            Assert.Equal("1", Label("lb_NrOfReservoirs"))
+            Assert.Equal("0", Label("lb_NrOfValves"))
+            Assert.StartsWith("Title one", Label("lb_Description1"))
+            Assert.StartsWith("Title three", Label("lb_Description3"))
+            Assert.Equal("LPS (Liter / Sekunde)", Label("lb_FlowUnitsName"))
+            Assert.Equal("3", Label("lb_NrOfTimeSteps"))
+            Assert.Equal(FileName, Label("lb_CurrentFileName"))
+            Assert.Equal(Format(1563 / 1024, "0.0kB"), Label("lb_FileSize"))
+            Assert.Equal(ResultFile.Magic.ToString, Label("lb_MagicNumber"))
+        End Using
+        File.Delete(FileName)
+    End Sub
+
+    <Fact>
+    Public Sub ReadFileGivesCountsStaticDataAndStatistics()
+        Dim FileName As String = ResultFile.Write(Path.GetTempFileName())
+        Dim Reader As New _EPANETReaderClass
+        Reader.ReadFile(FileName)
+        File.Delete(FileName)
+        With Reader.Results
+            Assert.Equal(3, Reader.NrOfTimeSteps)
+            Assert.Equal(1563, Reader.FileSize)
+            Assert.Equal(3, .Prolog.Header.NrOfNodes)
+            Assert.Equal(2, .Prolog.Header.NrOfLinks)
+            Assert.Equal(_EPANETReaderClass.FlowUnitsOption.litersPerSecond, .Prolog.Header.FlowUnitsOption)
+            Assert.Equal(ResultFile.Magic, .Prolog.Header.MagicNumber)
+            Assert.Equal(ResultFile.Magic, .Epilog.MagicNumber)
+            Assert.StartsWith("J'2" & vbNullChar, .DynamicResults.Nodes(1).ID)
+            Assert.Equal(20.5F, .DynamicResults.Nodes(1).Elevation)
+            Assert.Equal(100.0F, .DynamicResults.Links(0).Length)
+            Assert.Equal(0.3F, .DynamicResults.Links(0).Diameter)
+            Assert.Equal(2, .DynamicResults.Links(1).Type)
+            Assert.Equal(_EPANETReaderClass.enum_LinkType.Pump, .Prolog.Data.LinkType(1))
+            Assert.Equal(2, .EnergyUse(0).LinkIndex)
+            Assert.Equal(3, .Prolog.Data.TankNodeIndex(0))
+            ' Node 2, block 2 (pressure); link 1, block 6 (headloss)
+            For TimeStep As Integer = 0 To 2
+                Assert.Equal(ResultFile.Value(2, 2, TimeStep), .DynamicResults.Nodes(2).Results(TimeStep).Pressure)
+                Assert.Equal(ResultFile.Value(6, 1, TimeStep), .DynamicResults.Links(1).Results(TimeStep).Headloss1000)
+            Next
+            Assert.Equal(ResultFile.Value(0, 1, 1), .DynamicResults.Nodes(1).Results_Min.Demand)
+            Assert.Equal(ResultFile.Value(0, 1, 2), .DynamicResults.Nodes(1).Results_Max.Demand)
+            Assert.Equal(ResultFile.Value(0, 1, 1) + 4, .DynamicResults.Nodes(1).Results_Average.Demand)
+            Assert.Equal(ResultFile.Value(4, 1, 1), .DynamicResults.Links(1).Results_Min.Flow)
+            Assert.Equal(ResultFile.Value(4, 1, 2), .DynamicResults.Links(1).Results_Max.Flow)
+            Assert.Equal(ResultFile.Value(5, 0, 1) + 4, .DynamicResults.Links(0).Results_Average.Velocity)
+        End With
+    End Sub
+
+End Class
