@@ -42,4 +42,17 @@ Public Class FormTests
         Assert.True(MainWindow.IsDisposed)
     End Sub
 
+    <Fact>
+    Public Sub InfoShowsTheAboutBoxWithLogoAndVersion()
+        Using MainWindow As New Form1
+            CType(GetMember(MainWindow, "InfoToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+            Dim Box As _AboutBox = Application.OpenForms.OfType(Of _AboutBox)().Single()
+            Assert.NotNull(CType(GetMember(Box, "LogoPictureBox"), PictureBox).Image)
+            Assert.StartsWith("Version ", CType(GetMember(Box, "LabelVersion"), Label).Text)
+            Assert.StartsWith("Info über ", Box.Text)
+            CType(GetMember(Box, "OKButton"), Button).PerformClick()
+            Assert.True(Box.IsDisposed)
+        End Using
+    End Sub
+
 End Class
