@@ -1,6 +1,5 @@
 Imports System.Data.Odbc
 Imports System.IO
-Imports System.Windows.Forms
 Imports EPANET_Interpreter
 Imports Xunit
 
@@ -47,25 +46,21 @@ Public Class DatabaseTests
         End Using
     End Function
 
-    Private Function Label(ByVal Name As String) As String
-        Return CType(GetMember(MainWindow, Name), Label).Text
-    End Function
-
     <Fact>
     Public Sub DatabaseLabelsShowTheChosenFileOrPlaceholders()
         MainWindow.CurrentMUDBFileName = DatabaseName
         CallMember(MainWindow, "UpdateMUDBData")
-        Assert.Equal(DatabaseName, Label("lb_CurrentDBName"))
-        Assert.Equal("2008.1.0, Build 123", Label("lb_MUVersion"))
-        Assert.Equal(Format(FileLen(DatabaseName) / 1024, "0.0kB"), Label("lb_CurrentDBSize"))
+        Assert.Equal(DatabaseName, LabelText(MainWindow, "lb_CurrentDBName"))
+        Assert.Equal("2008.1.0, Build 123", LabelText(MainWindow, "lb_MUVersion"))
+        Assert.Equal(Format(FileLen(DatabaseName) / 1024, "0.0kB"), LabelText(MainWindow, "lb_CurrentDBSize"))
         Assert.Equal(2008, MainWindow.CurrentMUDBVersionYear)
         Assert.Equal(ConnectionState.Closed, MainWindow.ODBCConn.State)
 
         MainWindow.CurrentMUDBFileName = ""
         CallMember(MainWindow, "UpdateMUDBData")
-        Assert.Equal("-", Label("lb_CurrentDBDate"))
-        Assert.Equal("0.0kB", Label("lb_CurrentDBSize"))
-        Assert.Equal("-", Label("lb_MUVersion"))
+        Assert.Equal("-", LabelText(MainWindow, "lb_CurrentDBDate"))
+        Assert.Equal("0.0kB", LabelText(MainWindow, "lb_CurrentDBSize"))
+        Assert.Equal("-", LabelText(MainWindow, "lb_MUVersion"))
     End Sub
 
     ' Writes the small result file's nodes, links and pumps for TimeStep (-1: all steps).

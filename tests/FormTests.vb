@@ -15,6 +15,10 @@ Public Module Members
         Return Target.GetType().GetField(Name, Flags).GetValue(Target)
     End Function
 
+    Public Function LabelText(ByVal Target As Object, ByVal Name As String) As String
+        Return CType(GetMember(Target, Name), Label).Text
+    End Function
+
     ' Calls a private method; ByRef arguments are copied back into Args.
     Public Function CallMember(ByVal Target As Object, ByVal Name As String, ByVal ParamArray Args() As Object) As Object
         Return Target.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(Target, Args)
@@ -48,7 +52,7 @@ Public Class FormTests
             CType(GetMember(MainWindow, "InfoToolStripMenuItem"), ToolStripMenuItem).PerformClick()
             Dim Box As _AboutBox = Application.OpenForms.OfType(Of _AboutBox)().Single()
             Assert.NotNull(CType(GetMember(Box, "LogoPictureBox"), PictureBox).Image)
-            Assert.StartsWith("Version ", CType(GetMember(Box, "LabelVersion"), Label).Text)
+            Assert.StartsWith("Version ", LabelText(Box, "LabelVersion"))
             Assert.StartsWith("Info über ", Box.Text)
             CType(GetMember(Box, "OKButton"), Button).PerformClick()
             Assert.True(Box.IsDisposed)

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Windows.Forms
 Imports EPANET_Interpreter
 Imports Xunit
 
@@ -11,20 +10,19 @@ Public Class ReaderTests
         Using MainWindow As New Form1
             MainWindow.EPANET_Reader.ReadFile(FileName)
             CallMember(MainWindow, "UpdateEPANETHeaderData", MainWindow.EPANET_Reader)
-            Dim Label = Function(Name As String) CType(GetMember(MainWindow, Name), Label).Text
-            Assert.Equal("20012", Label("lb_EPANETVersion"))
-            Assert.Equal("2", Label("lb_NrOfNodes"))
-            Assert.Equal("1", Label("lb_NrOfPipes"))
-            Assert.Equal("1", Label("lb_NrOfPumps"))
-            Assert.Equal("1", Label("lb_NrOfReservoirs"))
-            Assert.Equal("0", Label("lb_NrOfValves"))
-            Assert.StartsWith("Title one", Label("lb_Description1"))
-            Assert.StartsWith("Title three", Label("lb_Description3"))
-            Assert.Equal("LPS (Liter / Sekunde)", Label("lb_FlowUnitsName"))
-            Assert.Equal("3", Label("lb_NrOfTimeSteps"))
-            Assert.Equal(FileName, Label("lb_CurrentFileName"))
-            Assert.Equal(Format(1563 / 1024, "0.0kB"), Label("lb_FileSize"))
-            Assert.Equal(ResultFile.Magic.ToString, Label("lb_MagicNumber"))
+            Assert.Equal("20012", LabelText(MainWindow, "lb_EPANETVersion"))
+            Assert.Equal("2", LabelText(MainWindow, "lb_NrOfNodes"))
+            Assert.Equal("1", LabelText(MainWindow, "lb_NrOfPipes"))
+            Assert.Equal("1", LabelText(MainWindow, "lb_NrOfPumps"))
+            Assert.Equal("1", LabelText(MainWindow, "lb_NrOfReservoirs"))
+            Assert.Equal("0", LabelText(MainWindow, "lb_NrOfValves"))
+            Assert.StartsWith("Title one", LabelText(MainWindow, "lb_Description1"))
+            Assert.StartsWith("Title three", LabelText(MainWindow, "lb_Description3"))
+            Assert.Equal("LPS (Liter / Sekunde)", LabelText(MainWindow, "lb_FlowUnitsName"))
+            Assert.Equal("3", LabelText(MainWindow, "lb_NrOfTimeSteps"))
+            Assert.Equal(FileName, LabelText(MainWindow, "lb_CurrentFileName"))
+            Assert.Equal(Format(1563 / 1024, "0.0kB"), LabelText(MainWindow, "lb_FileSize"))
+            Assert.Equal(ResultFile.Magic.ToString, LabelText(MainWindow, "lb_MagicNumber"))
         End Using
         File.Delete(FileName)
     End Sub

@@ -4,9 +4,8 @@ Imports System.Text
 ' Writes a small result file in the layout that _EPANETReaderClass.ReadFile reads: three nodes
 ' (the last a reservoir), two links (the second a pump), three time steps.
 Public Module ResultFile
-    Public ReadOnly NodeIDs() As String = {"J1", "J'2", "R1"}
-    Public ReadOnly LinkIDs() As String = {"P1", "PU1"}
-    Public ReadOnly LinkTypes() As Integer = {1, 2}
+    Private ReadOnly NodeIDs() As String = {"J1", "J'2", "R1"}
+    Private ReadOnly LinkIDs() As String = {"P1", "PU1"}
     ' Added to every dynamic value per step: the minimum is at step 1, the maximum at step 2,
     ' the average is 4.
     Public ReadOnly StepOffsets() As Single = {3, 0, 9}
@@ -18,7 +17,7 @@ Public Module ResultFile
         Return (Block + 1) * 100 + Index * 10 + StepOffsets(TimeStep)
     End Function
 
-    Public Function Write(ByVal FileName As String, Optional ByVal EpilogMagic As Integer = Magic) As String
+    Public Function Write(ByVal FileName As String) As String
         Using Out As New BinaryWriter(File.Create(FileName))
             For Each Number As Integer In {Magic, 20012, 3, 1, 2, 1, 0, 1, 0, LPS, 1, 0, 0, 3600, 7200}
                 Out.Write(Number)
@@ -31,7 +30,7 @@ Public Module ResultFile
             For Each ID As String In LinkIDs : Text(Out, ID, 41) : Next
             Out.Write(1) : Out.Write(2)                ' head nodes
             Out.Write(2) : Out.Write(3)                ' tail nodes
-            For Each LinkType As Integer In LinkTypes : Out.Write(LinkType) : Next
+            Out.Write(1) : Out.Write(2)                ' link types: pipe, pump
             Out.Write(3) : Out.Write(0.0F)             ' tank index, cross section
             For Each Elevation As Single In {10.5F, 20.5F, 30.5F} : Out.Write(Elevation) : Next
             Out.Write(100.0F) : Out.Write(0.0F)        ' lengths
@@ -48,7 +47,7 @@ Public Module ResultFile
                 Next
             Next
             For i As Integer = 1 To 4 : Out.Write(0.0F) : Next
-            Out.Write(3) : Out.Write(0) : Out.Write(EpilogMagic)
+            Out.Write(3) : Out.Write(0) : Out.Write(Magic)
         End Using
         Return FileName
     End Function
