@@ -31,8 +31,16 @@ Public Class ReaderTests
     Public Sub ReadFileGivesCountsStaticDataAndStatistics()
         Dim FileName As String = ResultFile.Write(Path.GetTempFileName())
         Dim Reader As New _EPANETReaderClass
-        Reader.ReadFile(FileName)
+        ' Another program holds the file open for reading; the reader only needs to read it.
+        Using Viewer As New FileStream(FileName, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Reader.ReadFile(FileName)
+        End Using
+        Dim Earlier As New EPANET_App._EPANETReaderClass
+        Earlier.ReadFile(FileName)
         File.Delete(FileName)
+        ' Each ID is its 41 bytes, padding included, and nothing of the next field.
+        Assert.Equal("J'2".PadRight(41, vbNullChar), Earlier.Results.DynamicResults.Nodes(1).ID)
+        Assert.Equal("P1".PadRight(41, vbNullChar), Earlier.Results.DynamicResults.Links(0).ID)
         With Reader.Results
             Assert.Equal(3, Reader.NrOfTimeSteps)
             Assert.Equal(1563, Reader.FileSize)
@@ -41,7 +49,8 @@ Public Class ReaderTests
             Assert.Equal(_EPANETReaderClass.FlowUnitsOption.litersPerSecond, .Prolog.Header.FlowUnitsOption)
             Assert.Equal(ResultFile.Magic, .Prolog.Header.MagicNumber)
             Assert.Equal(ResultFile.Magic, .Epilog.MagicNumber)
-            Assert.StartsWith("J'2" & vbNullChar, .DynamicResults.Nodes(1).ID)
+            Assert.Equal("J'2".PadRight(41, vbNullChar), .DynamicResults.Nodes(1).ID)
+            Assert.Equal("P1".PadRight(41, vbNullChar), .DynamicResults.Links(0).ID)
             Assert.Equal(20.5F, .DynamicResults.Nodes(1).Elevation)
             Assert.Equal(100.0F, .DynamicResults.Links(0).Length)
             Assert.Equal(0.3F, .DynamicResults.Links(0).Diameter)

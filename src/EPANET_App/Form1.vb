@@ -74,48 +74,51 @@ Public Class Form1
         If CurrentMUDBFileName <> "" Then
             ODBCConn.ConnectionString = "Driver={Microsoft Access Driver (*.mdb)};Dbq=" & CurrentMUDBFileName & ";"
             ODBCConn.Open()
-            With WhichEPANETReader
-                ' The total spans all three tables so the overall bar reaches 100 only after
-                ' pumps. For example, 10 nodes, 12 links and 2 pumps give 24.
-                ProgressDialog.NrOfElementsTotal = .Results.Prolog.Header.NrOfLinks + .Results.Prolog.Header.NrOfNodes + .Results.Prolog.Header.NrOfPumps
-                ProgressDialog.pb_CurrentElement.Value = 0
-                ProgressDialog.pb_TotalProgress.Value = 0
-                tmpResult = MsgBox("Sollen die Daten in die Datenbank eingetragen werden?" & vbNewLine & "Achtung: Die vorhandenen Ergebnisdaten in der Datenbank werden gelöscht, falls Sie ""JA"" wählen!", vbYesNo + vbQuestion)
+            Try
+                With WhichEPANETReader
+                    ' The total spans all three tables so the overall bar reaches 100 only after
+                    ' pumps. For example, 10 nodes, 12 links and 2 pumps give 24.
+                    ProgressDialog.NrOfElementsTotal = .Results.Prolog.Header.NrOfLinks + .Results.Prolog.Header.NrOfNodes + .Results.Prolog.Header.NrOfPumps
+                    ProgressDialog.pb_CurrentElement.Value = 0
+                    ProgressDialog.pb_TotalProgress.Value = 0
+                    tmpResult = MsgBox("Sollen die Daten in die Datenbank eingetragen werden?" & vbNewLine & "Achtung: Die vorhandenen Ergebnisdaten in der Datenbank werden gelöscht, falls Sie ""JA"" wählen!", vbYesNo + vbQuestion)
 
-                Select Case tmpResult
-                    Case vbYes
-                        ProgressDialog.Show()
-                        ProgressDialog.Label1.Update()
-                        ProgressDialog.NrOfElementsDone = 0
+                    Select Case tmpResult
+                        Case vbYes
+                            ProgressDialog.Show()
+                            ProgressDialog.Label1.Update()
+                            ProgressDialog.NrOfElementsDone = 0
 
-                        ''' Zuerst die Daten der Ergebnis-Tabelle löschen:
-                        tmpDBCmd = New OdbcCommand("DELETE FROM mw_ResNode WHERE 1", ODBCConn)
-                        ' The WHERE clause is true for every row, so each table is emptied
-                        ' completely before the new rows go in.
-                        tmpNrOfElements = tmpDBCmd.ExecuteNonQuery()
-                        tmpDBCmd.CommandText = "DELETE FROM mw_ResLink WHERE 1"
-                        tmpNrOfElements = tmpDBCmd.ExecuteNonQuery()
-                        tmpDBCmd.CommandText = "DELETE FROM mw_ResPump WHERE 1"
-                        tmpNrOfElements = tmpDBCmd.ExecuteNonQuery()
+                            ''' Zuerst die Daten der Ergebnis-Tabelle löschen:
+                            tmpDBCmd = New OdbcCommand("DELETE FROM mw_ResNode WHERE 1", ODBCConn)
+                            ' The WHERE clause is true for every row, so each table is emptied
+                            ' completely before the new rows go in.
+                            tmpNrOfElements = tmpDBCmd.ExecuteNonQuery()
+                            tmpDBCmd.CommandText = "DELETE FROM mw_ResLink WHERE 1"
+                            tmpNrOfElements = tmpDBCmd.ExecuteNonQuery()
+                            tmpDBCmd.CommandText = "DELETE FROM mw_ResPump WHERE 1"
+                            tmpNrOfElements = tmpDBCmd.ExecuteNonQuery()
 
-                        ''' Sodann alle eingelesenen Daten schreiben:
-                        ProgressDialog.lb_CurrentElement.Text = "Schreibe Knoten-Informationen..."
-                        ProgressDialog.lb_CurrentElement.Update()
-                        WriteNodeDataToDB(ODBCConn, .Results)
-                        ProgressDialog.lb_CurrentElement.Text = "Schreibe Link-Informationen..."
-                        ProgressDialog.lb_CurrentElement.Update()
-                        WriteLinkDataToDB(ODBCConn, .Results)
-                        ProgressDialog.lb_CurrentElement.Text = "Schreibe Pumpen-Informationen..."
-                        ProgressDialog.lb_CurrentElement.Update()
-                        WritePumpDataToDB(ODBCConn, .Results)
-                        MsgBox("Daten der RES-Datei wurden in die Ergebnis-Tabellen geschrieben!", vbInformation)
-                    Case vbCancel
-                End Select
+                            ''' Sodann alle eingelesenen Daten schreiben:
+                            ProgressDialog.lb_CurrentElement.Text = "Schreibe Knoten-Informationen..."
+                            ProgressDialog.lb_CurrentElement.Update()
+                            WriteNodeDataToDB(ODBCConn, .Results)
+                            ProgressDialog.lb_CurrentElement.Text = "Schreibe Link-Informationen..."
+                            ProgressDialog.lb_CurrentElement.Update()
+                            WriteLinkDataToDB(ODBCConn, .Results)
+                            ProgressDialog.lb_CurrentElement.Text = "Schreibe Pumpen-Informationen..."
+                            ProgressDialog.lb_CurrentElement.Update()
+                            WritePumpDataToDB(ODBCConn, .Results)
+                            MsgBox("Daten der RES-Datei wurden in die Ergebnis-Tabellen geschrieben!", vbInformation)
+                        Case vbCancel
+                    End Select
+                    ' Refreshes the database size and date, which change after the writes.
+                    UpdateMUDBData()
+                End With
+            Finally
                 ProgressDialog.Hide()
-                ' Refreshes the database size and date, which change after the writes.
-                UpdateMUDBData()
-            End With
-            ODBCConn.Close()
+                ODBCConn.Close()
+            End Try
         Else
             MsgBox("Es ist keine MikeURBAN-Datenbank ausgewählt. Die eingelesenen Daten wurden daher nicht in eine Datenbank geschrieben.", MsgBoxStyle.Exclamation)
         End If

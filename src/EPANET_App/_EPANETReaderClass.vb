@@ -31,8 +31,11 @@ Public Class _EPANETReaderClass
         ' The header is read first because all array sizes and section lengths below come from its
         ' counts. The VBFixedString fields fix how many bytes FileGet takes for each string.
         FileOpen(fn, WhichFileName, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared, -1)
-        FileGet(fn, Results.Prolog.Header, -1)
-        FileClose(fn)
+        Try
+            FileGet(fn, Results.Prolog.Header, -1)
+        Finally
+            FileClose(fn)
+        End Try
 
         ' A count of zero gives ReDim an upper bound of -1, which is an empty array, so the loops
         ' below simply skip that section.
@@ -54,7 +57,7 @@ Public Class _EPANETReaderClass
         If Results.Prolog.Header.NrOfPumps > 0 Then ReDim Results.EnergyUse(Results.Prolog.Header.NrOfPumps - 1)
 
         'Variante B
-        Dim Fileinfo As New IO.FileStream(WhichFileName, IO.FileMode.Open)
+        Dim Fileinfo As New IO.FileStream(WhichFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
         intLength = CInt(Fileinfo.Length)
         FileSize = intLength
         ' The whole file is held in memory, and intStartIndex indexes into this array from here
@@ -97,20 +100,20 @@ Public Class _EPANETReaderClass
         (32 * Results.Prolog.Header.NrOfLinks)
 
         ' The number of reporting periods is what remains after the fixed sections, divided by one
-        ' period's size. The 28 is the seven 4-byte epilog values. For example, 902 + 1198 + 88 +
+        ' period's size; integer division leaves out a partial period at the end. The 28 is the seven 4-byte epilog values. For example, 902 + 1198 + 88 +
         ' 28 + 3 × 544 = 3848 bytes gives 3 periods.
         intSummeZeitschritte = (intLength - 902 - _
                                 intResiduum - _
                                 intSizeOfEnergyUse - _
                                 28 _
-                                ) / _
+                                ) \ _
             intSizeOfDynamicOutCell
 
         ' Each ID is built one byte per character with ChrW, and padding bytes are not trimmed.
         ' The same text goes into both the description and the dynamic arrays.
         For i = Results.Prolog.Data.NodeIDString.GetLowerBound(0) To Results.Prolog.Data.NodeIDString.GetUpperBound(0)
             strIDText = ""
-            For j = intStartIndex To intStartIndex + 41
+            For j = intStartIndex To intStartIndex + 40
                 strIDText = strIDText & ChrW(FileData(j))
             Next
             Results.Prolog.Data.NodeIDString(i) = strIDText
@@ -120,7 +123,7 @@ Public Class _EPANETReaderClass
 
         For i = Results.Prolog.Data.LinkIDString.GetLowerBound(0) To Results.Prolog.Data.LinkIDString.GetUpperBound(0)
             strIDText = ""
-            For j = intStartIndex To intStartIndex + 41
+            For j = intStartIndex To intStartIndex + 40
                 strIDText = strIDText & ChrW(FileData(j))
             Next
             Results.Prolog.Data.LinkIDString(i) = strIDText
@@ -459,8 +462,8 @@ Public Class _EPANETReaderClass
 
     <Serializable()>
     Public Structure EPANET_PrologSectionData
-        <VBFixedString(42)> Public NodeIDString() As String
-        <VBFixedString(42)> Public LinkIDString() As String
+        <VBFixedString(41)> Public NodeIDString() As String
+        <VBFixedString(41)> Public LinkIDString() As String
         Public HeadNodeIndex() As Integer
         Public TailNodeIndex() As Integer
         Public LinkType() As enum_LinkType

@@ -68,103 +68,105 @@ Public Class Form1
 
 		If (Me.CurrentMUDBFileName <> "") Then
 			' OdbcConnection accepts a new ConnectionString only while it is closed. This holds
-			' here because UpdateMUDBData closed the connection after its last use.
+			' here because every use closes the connection again, also when a query fails.
 			Me.ODBCConn.ConnectionString = "Driver={Microsoft Access Driver (*.mdb)};Dbq=" & Me.CurrentMUDBFileName & ";"
 			Me.ODBCConn.Open()
+			Try
 
-			' Ermitteln, welche FlowUnits für die Ergebnis-Datenbank verwendet werden
-			DBCmd = New OdbcCommand("SELECT UnitsNo FROM mw_Project", Me.ODBCConn)
+				' Ermitteln, welche FlowUnits für die Ergebnis-Datenbank verwendet werden
+				DBCmd = New OdbcCommand("SELECT UnitsNo FROM mw_Project", Me.ODBCConn)
 
-			' Only the first row of mw_Project is read. The result is implicitly converted to
-			' Integer so it can be compared with the header's FlowUnitsOption.
-			MUR_ProjectUnitsNo = DBCmd.ExecuteScalar
+				' Only the first row of mw_Project is read. The result is implicitly converted to
+				' Integer so it can be compared with the header's FlowUnitsOption.
+				MUR_ProjectUnitsNo = DBCmd.ExecuteScalar
 
-			' Vergleichen der zuvor ermittelten FlowUnits mit den FlowUnits der RES-Datei
-			If (MUR_ProjectUnitsNo <> WhichEPANETReader.Results.Prolog.Header.FlowUnitsOption) Then
-				MsgBox("Hinweis: Die Einheiten in der RES-Datei [" & WhichEPANETReader.GetFlowUnitsNameAbbreviated(WhichEPANETReader.Results.Prolog.Header.FlowUnitsOption) & "] entsprechen nicht den Einheiten in der MikeURBAN-Datenbank [" & WhichEPANETReader.GetFlowUnitsNameAbbreviated(MUR_ProjectUnitsNo) & "]!" & vbCrLf & vbCrLf & "Bitte korrigieren Sie die Einstellungen in der MikeURBAN-Datenbank!", _
-				MsgBoxStyle.Information)
-			End If
+				' Vergleichen der zuvor ermittelten FlowUnits mit den FlowUnits der RES-Datei
+				If (MUR_ProjectUnitsNo <> WhichEPANETReader.Results.Prolog.Header.FlowUnitsOption) Then
+					MsgBox("Hinweis: Die Einheiten in der RES-Datei [" & WhichEPANETReader.GetFlowUnitsNameAbbreviated(WhichEPANETReader.Results.Prolog.Header.FlowUnitsOption) & "] entsprechen nicht den Einheiten in der MikeURBAN-Datenbank [" & WhichEPANETReader.GetFlowUnitsNameAbbreviated(MUR_ProjectUnitsNo) & "]!" & vbCrLf & vbCrLf & "Bitte korrigieren Sie die Einstellungen in der MikeURBAN-Datenbank!", _
+					MsgBoxStyle.Information)
+				End If
 
-			With WhichEPANETReader
-				' Each write function counts one element per node, link or pump, no matter how
-				' many time steps it writes. The total therefore reaches 100 % at the end.
-				' Example: 10 nodes, 12 links and 2 pumps give 24, and after the 10th node the bar
-				' shows 10/24*100 ≈ 41.7, rounded to 42.
-				Me.ProgressDialog.NrOfElementsTotal = .Results.Prolog.Header.NrOfLinks + .Results.Prolog.Header.NrOfNodes + .Results.Prolog.Header.NrOfPumps
-			End With
+				With WhichEPANETReader
+					' Each write function counts one element per node, link or pump, no matter how
+					' many time steps it writes. The total therefore reaches 100 % at the end.
+					' Example: 10 nodes, 12 links and 2 pumps give 24, and after the 10th node the bar
+					' shows 10/24*100 ≈ 41.7, rounded to 42.
+					Me.ProgressDialog.NrOfElementsTotal = .Results.Prolog.Header.NrOfLinks + .Results.Prolog.Header.NrOfNodes + .Results.Prolog.Header.NrOfPumps
+				End With
 
-			SQL = "SELECT Major_Version&'.'&Minor_Version&'.'&Release&', Build '&Build FROM m_CFGVersion"
-			DBCmd.CommandText = SQL
-			QueryResult = DBCmd.ExecuteScalar()
+				SQL = "SELECT Major_Version&'.'&Minor_Version&'.'&Release&', Build '&Build FROM m_CFGVersion"
+				DBCmd.CommandText = SQL
+				QueryResult = DBCmd.ExecuteScalar()
 
-			SelectTimeStepDialog.Label1.Text = "Die eingelesene RES-Datei enthält " & Format(WhichEPANETReader.NrOfTimeSteps, "0") & " Zeitschritte." & vbCrLf & vbCrLf & "Bitte wählen Sie den Zeitschritt, der in die Datenbank geschrieben werden soll:"
+				SelectTimeStepDialog.Label1.Text = "Die eingelesene RES-Datei enthält " & Format(WhichEPANETReader.NrOfTimeSteps, "0") & " Zeitschritte." & vbCrLf & vbCrLf & "Bitte wählen Sie den Zeitschritt, der in die Datenbank geschrieben werden soll:"
 
-			' Time steps are zero-based. A file with 24 steps allows the values 0 to 23, and that
-			' index is what ends up in TStep.
-			SelectTimeStepDialog.nud_TimeStep.Maximum = WhichEPANETReader.NrOfTimeSteps - 1
-			SelectTimeStepDialog.nud_TimeStep.Enabled = False
-			SelectTimeStepDialog.rb_AllTimeSteps.Checked = True
+				' Time steps are zero-based. A file with 24 steps allows the values 0 to 23, and that
+				' index is what ends up in TStep.
+				SelectTimeStepDialog.nud_TimeStep.Maximum = WhichEPANETReader.NrOfTimeSteps - 1
+				SelectTimeStepDialog.nud_TimeStep.Enabled = False
+				SelectTimeStepDialog.rb_AllTimeSteps.Checked = True
 
-			Select Case SelectTimeStepDialog.ShowDialog()
-				Case DialogResult.OK
-					If SelectTimeStepDialog.rb_AllTimeSteps.Checked Then
-						' -1 is the value the three write functions take to mean "every time
-						' step".
-						SelectedTimeStep = -1
-					Else
-						SelectedTimeStep = SelectTimeStepDialog.nud_TimeStep.Value
-					End If
-				Case DialogResult.Cancel
+				Select Case SelectTimeStepDialog.ShowDialog()
+					Case DialogResult.OK
+						If SelectTimeStepDialog.rb_AllTimeSteps.Checked Then
+							' -1 is the value the three write functions take to mean "every time
+							' step".
+							SelectedTimeStep = -1
+						Else
+							SelectedTimeStep = SelectTimeStepDialog.nud_TimeStep.Value
+						End If
+					Case DialogResult.Cancel
+						Exit Sub
+				End Select
 
-			End Select
+				Me.ProgressDialog.pb_CurrentElement.Value = 0
+				Me.ProgressDialog.pb_TotalProgress.Value = 0
 
-			Me.ProgressDialog.pb_CurrentElement.Value = 0
-			Me.ProgressDialog.pb_TotalProgress.Value = 0
+				Select Case MsgBox("Sollen die Daten in die Datenbank eingetragen werden?" & vbCrLf & "Achtung: Die vorhandenen Ergebnisdaten in der Datenbank werden gelöscht, falls Sie ""JA"" wählen!", MsgBoxStyle.Question Or MsgBoxStyle.YesNo)
+					Case MsgBoxResult.Yes
+						Me.ProgressDialog.Show()
+						' The inserts run on the UI thread without pumping messages, so labels are
+						' repainted explicitly with Update.
+						Me.ProgressDialog.Label1.Update()
 
-			Select Case MsgBox("Sollen die Daten in die Datenbank eingetragen werden?" & vbCrLf & "Achtung: Die vorhandenen Ergebnisdaten in der Datenbank werden gelöscht, falls Sie ""JA"" wählen!", MsgBoxStyle.Question Or MsgBoxStyle.YesNo)
-				Case MsgBoxResult.Yes
-					Me.ProgressDialog.Show()
-					' The inserts run on the UI thread without pumping messages, so labels are
-					' repainted explicitly with Update.
-					Me.ProgressDialog.Label1.Update()
+						Me.ProgressDialog.NrOfElementsDone = 0
 
-					Me.ProgressDialog.NrOfElementsDone = 0
+						' All three result tables are emptied before any insert. "WHERE 1" is true for
+						' every row in Access. The new OBJECTIDs start again at 1.
+						DBCmd = New OdbcCommand("DELETE FROM mw_ResNode WHERE 1", Me.ODBCConn)
+						QueryResult = DBCmd.ExecuteNonQuery												' Bestehende Ergebnis-Daten löschen
+						DBCmd.CommandText = "DELETE FROM mw_ResLink WHERE 1"
+						QueryResult = DBCmd.ExecuteNonQuery
+						DBCmd.CommandText = "DELETE FROM mw_ResPump WHERE 1"
+						QueryResult = DBCmd.ExecuteNonQuery
 
-					' All three result tables are emptied before any insert. "WHERE 1" is true for
-					' every row in Access. The new OBJECTIDs start again at 1.
-					DBCmd = New OdbcCommand("DELETE FROM mw_ResNode WHERE 1", Me.ODBCConn)
-					QueryResult = DBCmd.ExecuteNonQuery												' Bestehende Ergebnis-Daten löschen
-					DBCmd.CommandText = "DELETE FROM mw_ResLink WHERE 1"
-					QueryResult = DBCmd.ExecuteNonQuery
-					DBCmd.CommandText = "DELETE FROM mw_ResPump WHERE 1"
-					QueryResult = DBCmd.ExecuteNonQuery
+						Me.ProgressDialog.lb_CurrentElement.Text = "Schreibe Knoten-Informationen..."
+						Me.ProgressDialog.lb_CurrentElement.Update()
+						' Nodes must be written before links. Link OBJECTIDs are calculated to follow
+						' on from the node count, and the total progress assumes this order.
+						WriteNodeDataToDB(Me.ODBCConn, WhichEPANETReader.Results, SelectedTimeStep)			' Knoten-Infos der RES-Datei in die MuR-Datenbank schreiben
 
-					Me.ProgressDialog.lb_CurrentElement.Text = "Schreibe Knoten-Informationen..."
-					Me.ProgressDialog.lb_CurrentElement.Update()
-					' Nodes must be written before links. Link OBJECTIDs are calculated to follow
-					' on from the node count, and the total progress assumes this order.
-					WriteNodeDataToDB(Me.ODBCConn, WhichEPANETReader.Results, SelectedTimeStep)			' Knoten-Infos der RES-Datei in die MuR-Datenbank schreiben
+						Me.ProgressDialog.lb_CurrentElement.Text = "Schreibe Link-Informationen..."
+						Me.ProgressDialog.lb_CurrentElement.Update()
+						WriteLinkDataToDB(Me.ODBCConn, WhichEPANETReader.Results, SelectedTimeStep)			' Link-Infos der RES-Datei in die MuR-Datenbank schreiben
 
-					Me.ProgressDialog.lb_CurrentElement.Text = "Schreibe Link-Informationen..."
-					Me.ProgressDialog.lb_CurrentElement.Update()
-					WriteLinkDataToDB(Me.ODBCConn, WhichEPANETReader.Results, SelectedTimeStep)			' Link-Infos der RES-Datei in die MuR-Datenbank schreiben
+						Me.ProgressDialog.lb_CurrentElement.Text = "Schreibe Pumpen-Informationen..."
+						Me.ProgressDialog.lb_CurrentElement.Update()
+						WritePumpDataToDB(Me.ODBCConn, WhichEPANETReader.Results, SelectedTimeStep)			' Pumpen-Infos der RES-Datei in die MuR-Datenbank schreiben
 
-					Me.ProgressDialog.lb_CurrentElement.Text = "Schreibe Pumpen-Informationen..."
-					Me.ProgressDialog.lb_CurrentElement.Update()
-					WritePumpDataToDB(Me.ODBCConn, WhichEPANETReader.Results, SelectedTimeStep)			' Pumpen-Infos der RES-Datei in die MuR-Datenbank schreiben
-
-					MsgBox("Daten der RES-Datei wurden in die Ergebnis-Tabellen geschrieben!", MsgBoxStyle.Information)
+						MsgBox("Daten der RES-Datei wurden in die Ergebnis-Tabellen geschrieben!", MsgBoxStyle.Information)
 
 
-				Case MsgBoxResult.Cancel
-			End Select
+					Case MsgBoxResult.Cancel
+				End Select
 
-			Me.ProgressDialog.Hide()
-
-			' The connection is still open at this point, so UpdateMUDBData reuses it and closes
-			' it itself. Calling Close on an already closed OdbcConnection has no effect.
-			UpdateMUDBData()
-			Me.ODBCConn.Close()
+				' The connection is still open at this point, so UpdateMUDBData reuses it and closes
+				' it itself. Calling Close on an already closed OdbcConnection has no effect.
+				UpdateMUDBData()
+			Finally
+				Me.ProgressDialog.Hide()
+				Me.ODBCConn.Close()
+			End Try
 		Else
 			MsgBox("Es ist keine MikeURBAN-Datenbank ausgewählt. Die eingelesenen Daten wurden daher nicht in eine Datenbank geschrieben.", MsgBoxStyle.Exclamation)
 		End If
@@ -453,19 +455,21 @@ Public Class Form1
 				Me.ODBCConn.Open()
 			End If
 
-			DBCmd.Connection = Me.ODBCConn
-			SQL = "SELECT Major_Version&'.'&Minor_Version&'.'&Release&', Build '&Build FROM m_CFGVersion"
-			DBCmd.CommandText = SQL
-			VersionNo = DBCmd.ExecuteScalar
+			Try
+				DBCmd.Connection = Me.ODBCConn
+				SQL = "SELECT Major_Version&'.'&Minor_Version&'.'&Release&', Build '&Build FROM m_CFGVersion"
+				DBCmd.CommandText = SQL
+				VersionNo = DBCmd.ExecuteScalar
 
-			SQL = "SELECT Major_Version FROM m_CFGVersion"
-			DBCmd.CommandText = SQL
-			' Reads Major_Version from the first row of m_CFGVersion.
-			Me.CurrentMUDBVersionYear = DBCmd.ExecuteScalar()
-
-			' Closed even if it was open on entry. Callers must not expect an open connection
-			' after this call.
-			Me.ODBCConn.Close()
+				SQL = "SELECT Major_Version FROM m_CFGVersion"
+				DBCmd.CommandText = SQL
+				' Reads Major_Version from the first row of m_CFGVersion.
+				Me.CurrentMUDBVersionYear = DBCmd.ExecuteScalar()
+			Finally
+				' Closed even if it was open on entry. Callers must not expect an open connection
+				' after this call.
+				Me.ODBCConn.Close()
+			End Try
 			Me.lb_CurrentDBDate.Text = FileDateTime(Me.CurrentMUDBFileName)
 			Me.lb_CurrentDBSize.Text = Format(FileLen(Me.CurrentMUDBFileName) / 1024, "0.0kB")
 			Me.lb_MUVersion.Text = VersionNo

@@ -13,8 +13,8 @@ Public Class _EPANETReaderClass
 	''' </summary>
 	<Serializable()> _
 	Public Structure EPANET_PrologSectionData
-		<VBFixedString(42)> Dim NodeIDString() As String 'Table numberOfNodes * 42 characters
-		<VBFixedString(42)> Dim LinkIDString() As String 'Table numberOfLinks * 42 characters
+		<VBFixedString(41)> Dim NodeIDString() As String 'Table numberOfNodes * 41 characters
+		<VBFixedString(41)> Dim LinkIDString() As String 'Table numberOfLinks * 41 characters
 		Dim HeadNodeIndex() As Integer 'numberOfLinks * 4 Byte, FORTAN-Integer
 		Dim TailNodeIndex() As Integer 'numberOfLinks * 4 Byte, FORTAN-Integer
 		Dim LinkType() As enum_LinkType 'numberOfLinks * 4 Byte, FORTAN-Integer
@@ -269,9 +269,11 @@ Public Class _EPANETReaderClass
 		BufferVar1 = Me.Results.Prolog.Header
 		' FileGet fills the header fields in declaration order, with each fixed string taking its
 		' VBFixedString length. The file is then closed and read a second time as raw bytes.
-		FileGet(FileNumber, BufferVar1)
-
-		FileClose(FileNumber)
+		Try
+			FileGet(FileNumber, BufferVar1)
+		Finally
+			FileClose(FileNumber)
+		End Try
 		Me.Results.Prolog.Header = CType(BufferVar1, EPANET_PrologSectionHeader)
 		' ReDim with an upper bound of count - 1 gives an empty array when the count is 0, so the
 		' matching loops below do not run.
@@ -292,7 +294,7 @@ Public Class _EPANETReaderClass
 		'#######################################################
 
 		'20080422 : Test: Streaming auf FileContents.
-		fs = New System.IO.FileStream(WhichFileName, System.IO.FileMode.Open)
+		fs = New System.IO.FileStream(WhichFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
 
 		' CInt throws OverflowException for files longer than Integer.MaxValue bytes.
 		Dim FileSInLong As Integer = CInt(fs.Length)
@@ -328,11 +330,11 @@ Public Class _EPANETReaderClass
 		' per link (8 floats), matching the reads in the step loop below. Example: 10 nodes, 5
 		' links, 1 tank and 0 pumps give 763 + 4 + 28 = 795 fixed bytes after offset 902, and 320
 		' bytes per step. A 2657-byte file then yields (2657 - 902 - 795) / 320 = 3 steps.
-		NrOfTimeSteps = (FileSInLong - 902 - BytesPerTimeStep - BytesInPrologSection - 28) / BytesInReportValueSection
+		NrOfTimeSteps = (FileSInLong - 902 - BytesPerTimeStep - BytesInPrologSection - 28) \ BytesInReportValueSection
 
-		' CInt rounds to the nearest integer, with ties going to even, so a length that is not an
-		' exact multiple still gives a whole count. The local Double of the same name shadows this
-		' field inside ReadFile; only this line copies it out.
+		' Integer division counts whole steps only, so a partial step at the end of a file is
+		' neither read nor averaged. The local Double of the same name shadows this field inside
+		' ReadFile; only this line copies it out.
 		Me.NrOfTimeSteps = CInt(NrOfTimeSteps)
 
 		'#######################################################
@@ -380,16 +382,15 @@ Public Class _EPANETReaderClass
 
 		For Cnt As Integer = Me.Results.Prolog.Data.NodeIDString.GetLowerBound(0) To Me.Results.Prolog.Data.NodeIDString.GetUpperBound(0)
 			TempString = ""
-			' Each byte becomes one character through ChrW, so every ID is exactly 42 characters
+			' Each byte becomes one character through ChrW, so every ID is exactly 41 characters
 			' and keeps any padding bytes. Trim before comparing or displaying.
-			For j = Advance To Advance + 41
+			For j = Advance To Advance + 40
 				TempString &= ChrW(FileContents(j))
 			Next
 			Me.Results.Prolog.Data.NodeIDString(Cnt) = TempString
 			Me.Results.DynamicResults.Nodes(Cnt).ID = TempString
-			' Each ID is read as 42 bytes starting at Advance, but Advance moves on by 41. This
-			' 41-byte stride is what the byte totals above are built on, so the read width, the
-			' stride and those totals must change together.
+			' Each ID takes 41 bytes. This stride is what the byte totals above are built on, so
+			' the read width, the stride and those totals must change together.
 			Advance += 42 - 1
 		Next
 
@@ -414,7 +415,7 @@ Public Class _EPANETReaderClass
 
 		For Cnt As Integer = Me.Results.Prolog.Data.LinkIDString.GetLowerBound(0) To Me.Results.Prolog.Data.LinkIDString.GetUpperBound(0)
 			TempString = ""
-			For j = Advance To Advance + 41
+			For j = Advance To Advance + 40
 
 				TempString &= ChrW(FileContents(j))
 			Next
