@@ -100,8 +100,9 @@ Public Class _EPANETReaderClass
         (32 * Results.Prolog.Header.NrOfLinks)
 
         ' The number of reporting periods is what remains after the fixed sections, divided by one
-        ' period's size; integer division leaves out a partial period at the end. The 28 is the seven 4-byte epilog values. For example, 902 + 1198 + 88 +
-        ' 28 + 3 × 544 = 3848 bytes gives 3 periods.
+        ' period's size; integer division leaves out a partial period at the end. The 28 is the
+        ' seven 4-byte epilog values. For example, 902 + 1198 + 88 + 28 + 3 × 544 = 3848 bytes
+        ' gives 3 periods.
         intSummeZeitschritte = (intLength - 902 - _
                                 intResiduum - _
                                 intSizeOfEnergyUse - _
