@@ -23,8 +23,6 @@ Public Class _EPANETReaderClass
 
         Dim intResiduum As Integer
         Dim intLength As Integer
-        intLength = Runtime.InteropServices.Marshal.SizeOf(Results.Prolog.Header)
-        intLength = Len(Results.Prolog.Header)
 
         'Read Prolog
         Dim fn As Integer = FreeFile()
@@ -56,7 +54,6 @@ Public Class _EPANETReaderClass
         ' before indexing it.
         If Results.Prolog.Header.NrOfPumps > 0 Then ReDim Results.EnergyUse(Results.Prolog.Header.NrOfPumps - 1)
 
-        'Variante B
         Dim Fileinfo As New IO.FileStream(WhichFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
         intLength = CInt(Fileinfo.Length)
         FileSize = intLength
@@ -66,7 +63,6 @@ Public Class _EPANETReaderClass
         Fileinfo.Read(FileData, 0, intLength)
         Fileinfo.Close()
 
-        Dim FloatBuf(3) As Byte
         Dim intBuf As Integer
         Dim fltBuf As Single
         Dim i As Integer
@@ -77,12 +73,12 @@ Public Class _EPANETReaderClass
         ' so both must change together.
         Dim intStartIndex As Integer = 902
         Dim strIDText As String = ""
-        Dim ValueSize As Object
+        Dim ValueSize As Integer
         Dim intSizeOfDynamicOutCell As Integer
         Dim intSizeOfEnergyUse As Integer
 
         'Size of Report:
-        Dim intSummeZeitschritte As Double
+        Dim intSummeZeitschritte As Integer
         ' These are the byte sizes per element of the network description after the header. For
         ' example, 10 nodes, 12 links and 2 tanks give 450 + 732 + 16 = 1198 bytes.
         intResiduum = (45 * Results.Prolog.Header.NrOfNodes) + _
@@ -141,7 +137,6 @@ Public Class _EPANETReaderClass
         ' tank area, elevation, length, diameter. Each loop moves intStartIndex forward, so
         ' reordering any loop misreads every value after it.
         For i = Results.Prolog.Data.LinkIDString.GetLowerBound(0) To Results.Prolog.Data.LinkIDString.GetUpperBound(0)
-            intBuf = 0
             intBuf = System.BitConverter.ToInt32(FileData, intStartIndex)
             Results.Prolog.Data.HeadNodeIndex(i) = intBuf
             Results.DynamicResults.Links(i).IndexHeadNode = intBuf
@@ -149,7 +144,6 @@ Public Class _EPANETReaderClass
         Next
 
         For i = Results.Prolog.Data.LinkIDString.GetLowerBound(0) To Results.Prolog.Data.LinkIDString.GetUpperBound(0)
-            intBuf = 0
             intBuf = System.BitConverter.ToInt32(FileData, intStartIndex)
             Results.Prolog.Data.TailNodeIndex(i) = intBuf
             Results.DynamicResults.Links(i).IndexTailNode = intBuf
@@ -157,7 +151,6 @@ Public Class _EPANETReaderClass
         Next
 
         For i = Results.Prolog.Data.LinkIDString.GetLowerBound(0) To Results.Prolog.Data.LinkIDString.GetUpperBound(0)
-            intBuf = 0
             intBuf = System.BitConverter.ToInt32(FileData, intStartIndex)
             ' The description keeps the type as enum_LinkType, while the dynamic link keeps the
             ' raw integer.
@@ -168,7 +161,6 @@ Public Class _EPANETReaderClass
 
 
         For i = Results.Prolog.Data.TankNodeIndex.GetLowerBound(0) To Results.Prolog.Data.TankNodeIndex.GetUpperBound(0)
-            intBuf = 0
             intBuf = System.BitConverter.ToInt32(FileData, intStartIndex)
             Results.Prolog.Data.TankNodeIndex(i) = intBuf
             intStartIndex += ValueSize
@@ -205,45 +197,38 @@ Public Class _EPANETReaderClass
         If Results.Prolog.Header.NrOfPumps > 0 Then
             ' The field order here must match the 28 bytes per pump used in intSizeOfEnergyUse.
             For i = 0 To Results.Prolog.Header.NrOfPumps - 1
-                intBuf = 0
                 intBuf = System.BitConverter.ToInt32(FileData, intStartIndex)
-                Results.EnergyUse(i).LinkIndex = CInt(intBuf.ToString)
+                Results.EnergyUse(i).LinkIndex = intBuf
                 intStartIndex += ValueSize
 
-                fltBuf = 0
                 fltBuf = System.BitConverter.ToSingle(FileData, intStartIndex)
                 Results.EnergyUse(i).Utilization = fltBuf
                 intStartIndex += ValueSize
 
-                fltBuf = 0
                 fltBuf = System.BitConverter.ToSingle(FileData, intStartIndex)
                 Results.EnergyUse(i).Efficiency = fltBuf
                 intStartIndex += ValueSize
 
 
-                fltBuf = 0
                 fltBuf = System.BitConverter.ToSingle(FileData, intStartIndex)
                 Results.EnergyUse(i).kWattsPerUnit = fltBuf
                 intStartIndex += ValueSize
 
-                fltBuf = 0
                 fltBuf = System.BitConverter.ToSingle(FileData, intStartIndex)
                 Results.EnergyUse(i).kWatts = fltBuf
                 intStartIndex += ValueSize
 
-                fltBuf = 0
                 fltBuf = System.BitConverter.ToSingle(FileData, intStartIndex)
                 Results.EnergyUse(i).PeakkWatts = fltBuf
                 intStartIndex += ValueSize
 
-                fltBuf = 0
                 fltBuf = System.BitConverter.ToSingle(FileData, intStartIndex)
                 Results.EnergyUse(i).AverageCostPerDay = fltBuf
                 intStartIndex += ValueSize
             Next
         End If
         ' This skip is the +4 in intSizeOfEnergyUse and runs whether or not there are pumps.
-        intStartIndex += 1 * 4 'ENDTOKEN
+        intStartIndex += ValueSize 'ENDTOKEN
 
         ' Each period overwrites the same Nodes and Links fields, so after the loop only the last
         ' period's values remain. If the computed count is below 1, no period is read and these
@@ -350,9 +335,9 @@ Public Class _EPANETReaderClass
         Results.Epilog.MagicNumber = System.BitConverter.ToInt32(FileData, intStartIndex)
         intStartIndex += ValueSize
 
-        ' VB evaluates this as (A = B) = False, so the warning shows only when the two check
-        ' numbers differ. Loading is not stopped, and Results keeps what was read.
-        If Results.Prolog.Header.MagicNumber = Results.Epilog.MagicNumber = False Then
+        ' The warning shows only when the two check numbers differ. Loading is not stopped, and
+        ' Results keeps what was read.
+        If Results.Prolog.Header.MagicNumber <> Results.Epilog.MagicNumber Then
             MsgBox("WARNUNG: Eingelesene Prüfzahlen stimmen nicht überein! Dies deutet möglicherweise auf eine fehlerhafte Binärdatei hin!", MsgBoxStyle.Critical)
         End If
     End Sub

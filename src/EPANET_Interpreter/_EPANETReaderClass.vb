@@ -249,9 +249,6 @@ Public Class _EPANETReaderClass
 		Me.Results = New EPANETOutputFileData_struct()
 		Me.FileName = WhichFileName
 
-		Dim Bytes As Integer = Marshal.SizeOf(Me.Results.Prolog.Header)
-		Dim bytes2 As Integer = Len(Me.Results.Prolog.Header)
-
 		'Vorgehen:
 		'Zunächst alle Daten des Dateikopfes (Prolog) einlesen, damit man weiß, wie viele Einträge in den einzelnen Tabellen
 		'welchen Datentyp aufweisen. 4 Byte-Integers können auch als Indizes interpretiert werden.
@@ -293,7 +290,6 @@ Public Class _EPANETReaderClass
 
 		'#######################################################
 
-		'20080422 : Test: Streaming auf FileContents.
 		fs = New System.IO.FileStream(WhichFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
 
 		' CInt throws OverflowException for files longer than Integer.MaxValue bytes.
@@ -307,7 +303,6 @@ Public Class _EPANETReaderClass
 		fs.Read(FileContents, 0, FileSInLong)
 		fs.Close()
 
-		Dim FourbyteBuffer(3) As Byte
 		Dim NodeLinkIndex As Integer
 
 		' Node IDs begin at byte offset 902 of the file, and every later offset is reached by
@@ -391,7 +386,7 @@ Public Class _EPANETReaderClass
 			Me.Results.DynamicResults.Nodes(Cnt).ID = TempString
 			' Each ID takes 41 bytes. This stride is what the byte totals above are built on, so
 			' the read width, the stride and those totals must change together.
-			Advance += 42 - 1
+			Advance += 41
 		Next
 
 		For Cnt As Integer = Me.Results.Prolog.Data.LinkIDString.GetLowerBound(0) To Me.Results.Prolog.Data.LinkIDString.GetUpperBound(0)
@@ -421,17 +416,15 @@ Public Class _EPANETReaderClass
 			Next
 			Me.Results.Prolog.Data.LinkIDString(Cnt) = TempString
 			Me.Results.DynamicResults.Links(Cnt).ID = TempString
-			Advance += 42 - 1
+			Advance += 41
 		Next
 		'Some basic data starts here: e.g. IndexHeadNode, IndexTailNodes, LinkType, TankNode, CrosssectionOfTank,...
 
-		Dim Advanced As Object = 4
-		' Advanced is an Object holding 4, so Advance += Advanced relies on late binding. Every
-		' numeric field in this file is 4 bytes wide, and these blocks must be read in exactly
-		' this order: head, tail, type, tank index, tank cross section, elevation, length,
-		' diameter, pumps.
+		Dim Advanced As Integer = 4
+		' Advanced is the width of one value: every numeric field in this file is 4 bytes wide,
+		' and these blocks must be read in exactly this order: head, tail, type, tank index, tank
+		' cross section, elevation, length, diameter, pumps.
 		For Cnt As Integer = Me.Results.Prolog.Data.LinkIDString.GetLowerBound(0) To Me.Results.Prolog.Data.LinkIDString.GetUpperBound(0)
-			NodeLinkIndex = 0
 			' BitConverter decodes in the machine's byte order. An offset within 3 bytes of the
 			' array end throws ArgumentException.
 			NodeLinkIndex = System.BitConverter.ToInt32(FileContents, Advance)
@@ -441,7 +434,6 @@ Public Class _EPANETReaderClass
 		Next
 
 		For Cnt As Integer = Me.Results.Prolog.Data.LinkIDString.GetLowerBound(0) To Me.Results.Prolog.Data.LinkIDString.GetUpperBound(0)
-			NodeLinkIndex = 0
 			NodeLinkIndex = System.BitConverter.ToInt32(FileContents, Advance)
 			Me.Results.Prolog.Data.TailNodeIndex(Cnt) = NodeLinkIndex
 			Me.Results.DynamicResults.Links(Cnt).IndexTailNode = NodeLinkIndex
@@ -449,7 +441,6 @@ Public Class _EPANETReaderClass
 		Next
 
 		For Cnt As Integer = Me.Results.Prolog.Data.LinkIDString.GetLowerBound(0) To Me.Results.Prolog.Data.LinkIDString.GetUpperBound(0)
-			NodeLinkIndex = 0
 			NodeLinkIndex = System.BitConverter.ToInt32(FileContents, Advance)
 			' CType to an enum does not validate, so a type code outside 0 to 8 is stored as is.
 			Me.Results.Prolog.Data.LinkType(Cnt) = CType(NodeLinkIndex, enum_LinkType)
@@ -458,7 +449,6 @@ Public Class _EPANETReaderClass
 		Next
 
 		For Cnt As Integer = Me.Results.Prolog.Data.TankNodeIndex.GetLowerBound(0) To Me.Results.Prolog.Data.TankNodeIndex.GetUpperBound(0)
-			NodeLinkIndex = 0
 			NodeLinkIndex = System.BitConverter.ToInt32(FileContents, Advance)
 			Me.Results.Prolog.Data.TankNodeIndex(Cnt) = NodeLinkIndex
 			Advance += Advanced
@@ -491,32 +481,25 @@ Public Class _EPANETReaderClass
 
 		If Me.Results.Prolog.Header.NrOfPumps > 0 Then
 			For Cnt As Integer = 0 To Me.Results.Prolog.Header.NrOfPumps - 1
-				Temp4ByteInteger = 0
 				Temp4ByteInteger = System.BitConverter.ToInt32(FileContents, Advance)
 
-				Me.Results.EnergyUse(Cnt).LinkIndex = CInt(Temp4ByteInteger.ToString)
+				Me.Results.EnergyUse(Cnt).LinkIndex = Temp4ByteInteger
 				Advance += Advanced
-				TempSingleFloat = 0
 				TempSingleFloat = System.BitConverter.ToSingle(FileContents, Advance)
 				Me.Results.EnergyUse(Cnt).Utilization = TempSingleFloat
 				Advance += Advanced
-				TempSingleFloat = 0
 				TempSingleFloat = System.BitConverter.ToSingle(FileContents, Advance)
 				Me.Results.EnergyUse(Cnt).Efficiency = TempSingleFloat
 				Advance += Advanced
-				TempSingleFloat = 0
 				TempSingleFloat = System.BitConverter.ToSingle(FileContents, Advance)
 				Me.Results.EnergyUse(Cnt).kWattsPerUnit = TempSingleFloat
 				Advance += Advanced
-				TempSingleFloat = 0
 				TempSingleFloat = System.BitConverter.ToSingle(FileContents, Advance)
 				Me.Results.EnergyUse(Cnt).kWatts = TempSingleFloat
 				Advance += Advanced
-				TempSingleFloat = 0
 				TempSingleFloat = System.BitConverter.ToSingle(FileContents, Advance)
 				Me.Results.EnergyUse(Cnt).PeakkWatts = TempSingleFloat
 				Advance += Advanced
-				TempSingleFloat = 0
 				TempSingleFloat = System.BitConverter.ToSingle(FileContents, Advance)
 				Me.Results.EnergyUse(Cnt).AverageCostPerDay = TempSingleFloat
 				Advance += Advanced
