@@ -21,7 +21,7 @@ Public Class _EPANETReaderClass
 
         FileName = WhichFileName
 
-        Dim intResiduum As Integer
+        Dim intSizeOfPrologData As Integer
         Dim intLength As Integer
 
         'Read Prolog
@@ -81,7 +81,7 @@ Public Class _EPANETReaderClass
         Dim intSummeZeitschritte As Integer
         ' These are the byte sizes per element of the network description after the header. For
         ' example, 10 nodes, 12 links and 2 tanks give 450 + 732 + 16 = 1198 bytes.
-        intResiduum = (45 * Results.Prolog.Header.NrOfNodes) + _
+        intSizeOfPrologData = (45 * Results.Prolog.Header.NrOfNodes) + _
                     (61 * Results.Prolog.Header.NrOfLinks) + _
                     (8 * Results.Prolog.Header.NrOfReservoiresAndTanks)
 
@@ -100,7 +100,7 @@ Public Class _EPANETReaderClass
         ' seven 4-byte epilog values. For example, 902 + 1198 + 88 + 28 + 3 × 544 = 3848 bytes
         ' gives 3 periods.
         intSummeZeitschritte = (intLength - 902 - _
-                                intResiduum - _
+                                intSizeOfPrologData - _
                                 intSizeOfEnergyUse - _
                                 28 _
                                 ) \ _

@@ -237,11 +237,11 @@ Public Class _EPANETReaderClass
 		Dim TempString As String
 		Dim Advance As Integer
 		Dim NrOfTimeSteps As Double
-		Dim BytesPerTimeStep As Integer
+		Dim BytesInPrologSection As Integer
 		Dim FileNumber As Integer
 		Dim Temp4ByteInteger As Integer
 		Dim TempSingleFloat As Single
-		Dim BufferVar1 As System.ValueType
+		Dim HeaderBuffer As System.ValueType
 		Dim ThisTimeStep As Integer
 
 		'#######################################################
@@ -263,15 +263,15 @@ Public Class _EPANETReaderClass
 		FileNumber = FreeFile()
 		FileOpen(FileNumber, WhichFileName, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
 
-		BufferVar1 = Me.Results.Prolog.Header
+		HeaderBuffer = Me.Results.Prolog.Header
 		' FileGet fills the header fields in declaration order, with each fixed string taking its
 		' VBFixedString length. The file is then closed and read a second time as raw bytes.
 		Try
-			FileGet(FileNumber, BufferVar1)
+			FileGet(FileNumber, HeaderBuffer)
 		Finally
 			FileClose(FileNumber)
 		End Try
-		Me.Results.Prolog.Header = CType(BufferVar1, EPANET_PrologSectionHeader)
+		Me.Results.Prolog.Header = CType(HeaderBuffer, EPANET_PrologSectionHeader)
 		' ReDim with an upper bound of count - 1 gives an empty array when the count is 0, so the
 		' matching loops below do not run.
 		ReDim Me.Results.Prolog.Data.LinkIDString(Me.Results.Prolog.Header.NrOfLinks - 1)
@@ -293,14 +293,14 @@ Public Class _EPANETReaderClass
 		fs = New System.IO.FileStream(WhichFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
 
 		' CInt throws OverflowException for files longer than Integer.MaxValue bytes.
-		Dim FileSInLong As Integer = CInt(fs.Length)
+		Dim FileLength As Integer = CInt(fs.Length)
 
-		FileSize = FileSInLong
+		FileSize = FileLength
 
-		ReDim FileContents(FileSInLong - 1)
+		ReDim FileContents(FileLength - 1)
 		' The whole file is held in memory, and every later value is decoded from this array by
 		' offset.
-		fs.Read(FileContents, 0, FileSInLong)
+		fs.Read(FileContents, 0, FileLength)
 		fs.Close()
 
 		Dim NodeLinkIndex As Integer
@@ -312,20 +312,20 @@ Public Class _EPANETReaderClass
 		TempString = ""
 		'########################## Section: Therein, constructing strings for NodeID, LinkID ################
 
-		BytesPerTimeStep = 45 * Me.Results.Prolog.Header.NrOfNodes + 61 * Me.Results.Prolog.Header.NrOfLinks + _
+		BytesInPrologSection = 45 * Me.Results.Prolog.Header.NrOfNodes + 61 * Me.Results.Prolog.Header.NrOfLinks + _
 		8 * Me.Results.Prolog.Header.NrOfReservoiresAndTanks
 		' 28 bytes per pump is the seven 4-byte values read in the pump loop. The extra 4 is the
-		' block skipped after that loop. The BytesPerTimeStep figure above counts prolog bytes: 45
-		' per node (41-byte ID stride plus elevation), 61 per link (41 plus head, tail, type,
+		' block skipped after that loop. The BytesInPrologSection figure above counts prolog bytes:
+		' 45 per node (41-byte ID stride plus elevation), 61 per link (41 plus head, tail, type,
 		' length, diameter) and 8 per tank (index plus cross section).
-		Dim BytesInPrologSection As Integer = 28 * Me.Results.Prolog.Header.NrOfPumps + 4 'BytesForPumpIndicesPlusEnergyValues plus another unknown four bytes at the end
-		Dim BytesInReportValueSection As Integer = 16 * Me.Results.Prolog.Header.NrOfNodes + 32 * Me.Results.Prolog.Header.NrOfLinks
+		Dim BytesInEnergySection As Integer = 28 * Me.Results.Prolog.Header.NrOfPumps + 4 'BytesForPumpIndicesPlusEnergyValues plus another unknown four bytes at the end
+		Dim BytesPerTimeStep As Integer = 16 * Me.Results.Prolog.Header.NrOfNodes + 32 * Me.Results.Prolog.Header.NrOfLinks
 		' The timestep count is whatever remains after the prolog, energy and epilog blocks,
 		' divided by the bytes of one step. The step size is 16 bytes per node (4 floats) and 32
 		' per link (8 floats), matching the reads in the step loop below. Example: 10 nodes, 5
 		' links, 1 tank and 0 pumps give 763 + 4 + 28 = 795 fixed bytes after offset 902, and 320
 		' bytes per step. A 2657-byte file then yields (2657 - 902 - 795) / 320 = 3 steps.
-		NrOfTimeSteps = (FileSInLong - 902 - BytesPerTimeStep - BytesInPrologSection - 28) \ BytesInReportValueSection
+		NrOfTimeSteps = (FileLength - 902 - BytesInPrologSection - BytesInEnergySection - 28) \ BytesPerTimeStep
 
 		' Integer division counts whole steps only, so a partial step at the end of a file is
 		' neither read nor averaged. The local Double of the same name shadows this field inside
@@ -506,7 +506,7 @@ Public Class _EPANETReaderClass
 			Next
 		End If
 
-		' These 4 bytes are counted in BytesInPrologSection, so the first timestep starts right
+		' These 4 bytes are counted in BytesInEnergySection, so the first timestep starts right
 		' after them.
 		Advance += 4 'skip 4 unknown bytes at end of epanet report section
 
