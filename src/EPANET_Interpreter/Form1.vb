@@ -191,8 +191,8 @@ Public Class Form1
 	' Schreibt die Daten aller Knoten eines spezifischen Zeitschritts in die MikeURBAN-Datenbank. Der Timestep-Index muss definiert werden. Mit -1 wird angegeben, dass alle Zeitschritte geschrieben werden
 	Public Function WriteNodeDataToDB(ByRef DBConn As OdbcConnection, ByRef OutputFileData As _EPANETReaderClass.EPANETOutputFileData_struct, ByVal TimeStepIndex As Integer) As Integer
 		Dim DBCmd As New OdbcCommand
-		Dim ID As String
-		Dim Null As String
+		Dim SQL As String
+		Dim ValueList As String
 		Dim strID As String
 		Dim StartTimeStep As Integer
 		Dim EndTimeStep As Integer
@@ -213,45 +213,45 @@ Public Class Form1
 				EndTimeStep = TimeStepIndex
 			End If
 			For j = StartTimeStep To EndTimeStep
-				ID = "INSERT INTO mw_ResNode (OBJECTID, MUID, Demand, Pressure, Grade, Elev, Chemical, Demand_Max, Pressure_Max, Grade_Max, Chemical_Max, Demand_Min, Pressure_Min, Grade_Min, Chemical_Min, Demand_Avg, Pressure_Avg, Grade_Avg, Chemical_Avg, TStep) VALUES ("
+				SQL = "INSERT INTO mw_ResNode (OBJECTID, MUID, Demand, Pressure, Grade, Elev, Chemical, Demand_Max, Pressure_Max, Grade_Max, Chemical_Max, Demand_Min, Pressure_Min, Grade_Min, Chemical_Min, Demand_Avg, Pressure_Avg, Grade_Avg, Chemical_Avg, TStep) VALUES ("
 
-				Null = ""
+				ValueList = ""
 				' Substring(0, Length) passes the whole ID; trimming happens only at the first
 				' null char.
 				strID = Me.ConvertFixedCharArrayToString(OutputFileData.DynamicResults.Nodes(i).ID.Substring(0, OutputFileData.DynamicResults.Nodes(i).ID.Length))
 
 				' OBJECTID is the 1-based node position (i + 1).
-				Me.AddResultToList(Null, (1 + i), False)	' OBJECTID
-				Me.AddResultToList(Null, strID, True)	' MUID
+				Me.AddResultToList(ValueList, (1 + i), False)	' OBJECTID
+				Me.AddResultToList(ValueList, strID, True)	' MUID
 				' Values are turned into text using the current culture. A decimal comma such as
 				' 12,5 is changed to 12.5, because the SQL literal needs a point.
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results(j).Demand, ",", "."), False)	' Current Demand
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results(j).Pressure, ",", "."), False)	' Current Pressure
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results(j).Head, ",", "."), False)	' Current Head
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Elevation, ",", "."), False)	' Current Elevation
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results(j).Quality, ",", "."), False)	' Current Quality
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results(j).Demand, ",", "."), False)	' Current Demand
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results(j).Pressure, ",", "."), False)	' Current Pressure
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results(j).Head, ",", "."), False)	' Current Head
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Elevation, ",", "."), False)	' Current Elevation
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results(j).Quality, ",", "."), False)	' Current Quality
 
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Max.Demand, ",", "."), False)	' Demand Max
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Max.Pressure, ",", "."), False)	' Pressure Max
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Max.Head, ",", "."), False)	' Head Max
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Max.Quality, ",", "."), False)	' Quality Max
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Max.Demand, ",", "."), False)	' Demand Max
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Max.Pressure, ",", "."), False)	' Pressure Max
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Max.Head, ",", "."), False)	' Head Max
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Max.Quality, ",", "."), False)	' Quality Max
 
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Min.Demand, ",", "."), False)	' Demand Min
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Min.Pressure, ",", "."), False)	' Pressure Min
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Min.Head, ",", "."), False)	' Head Min
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Min.Quality, ",", "."), False)	' Quality Min
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Min.Demand, ",", "."), False)	' Demand Min
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Min.Pressure, ",", "."), False)	' Pressure Min
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Min.Head, ",", "."), False)	' Head Min
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Min.Quality, ",", "."), False)	' Quality Min
 
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Average.Demand, ",", "."), False)	' Demand Avg
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Average.Pressure, ",", "."), False)	' Pressure Avg
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Average.Head, ",", "."), False)	' Head Avg
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Average.Quality, ",", "."), False)	' Quality Avg
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Average.Demand, ",", "."), False)	' Demand Avg
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Average.Pressure, ",", "."), False)	' Pressure Avg
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Average.Head, ",", "."), False)	' Head Avg
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Nodes(i).Results_Average.Quality, ",", "."), False)	' Quality Avg
 
 				' TStep holds the zero-based step index j.
-				Me.AddResultToList(Null, j, False)		' TStep
+				Me.AddResultToList(ValueList, j, False)		' TStep
 
-				ID = ID & Null & ");"
+				SQL = SQL & ValueList & ");"
 
-				DBCmd.CommandText = ID
+				DBCmd.CommandText = SQL
 				QueryResult = DBCmd.ExecuteNonQuery()
 			Next
 
@@ -273,8 +273,8 @@ Public Class Form1
 	' Schreibt die Daten aller Links in die MikeURBAN-Datenbank, der Timestep-Index muss angegeben werden. Wird als Timestep-Index -1 verwendet, so werden die Ergebnisse aller Zeitschritte geschrieben
 	Public Function WriteLinkDataToDB(ByRef DBConn As OdbcConnection, ByRef OutputFileData As _EPANETReaderClass.EPANETOutputFileData_struct, ByVal TimeStepIndex As Integer) As Integer
 		Dim DBCmd As New OdbcCommand
-		Dim ID As String
-		Dim Null As String
+		Dim SQL As String
+		Dim ValueList As String
 		Dim strID As String
 		Dim StartTimeStep As Integer
 		Dim EndTimeStep As Integer
@@ -293,35 +293,35 @@ Public Class Form1
 				EndTimeStep = TimeStepIndex
 			End If
 			For j = StartTimeStep To EndTimeStep
-				ID = "INSERT INTO mw_ResLink (OBJECTID, MUID, LinkType, Diameter, L, Flow, Velocity, Headloss1000, Flow_Max, Velocity_Max, Headloss1000_Max, Flow_Min, Velocity_Min, Headloss1000_Min, Flow_Avg, Velocity_Avg, Headloss1000_Avg, TStep) VALUES ("
+				SQL = "INSERT INTO mw_ResLink (OBJECTID, MUID, LinkType, Diameter, L, Flow, Velocity, Headloss1000, Flow_Max, Velocity_Max, Headloss1000_Max, Flow_Min, Velocity_Min, Headloss1000_Min, Flow_Avg, Velocity_Avg, Headloss1000_Avg, TStep) VALUES ("
 
-				Null = ""
+				ValueList = ""
 				strID = Me.ConvertFixedCharArrayToString(OutputFileData.DynamicResults.Links(i).ID.Substring(0, OutputFileData.DynamicResults.Links(i).ID.Length))
 
 				' Link OBJECTIDs are offset by the node count. With node indices 0..99, link 0
 				' gets 100 and link 5 gets 105.
-				Me.AddResultToList(Null, (OutputFileData.DynamicResults.Nodes.GetUpperBound(0) + 1) + i, False)	' OBJECTID
-				Me.AddResultToList(Null, strID, True)	' MUID
-				Me.AddResultToList(Null, OutputFileData.DynamicResults.Links(i).Type.ToString, False)	' LinkType
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Diameter, ",", "."), False)	' Diameter
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Length, ",", "."), False)	' Length
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results(j).Flow, ",", "."), False)	' Current Flow
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results(j).Velocity, ",", "."), False)	' Current Velocity
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results(j).Headloss1000, ",", "."), False)	' Current Headloss1000
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results_Max.Flow, ",", "."), False)	' Flow Results_Max
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results_Max.Velocity, ",", "."), False)	' Velocity Results_Max
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results_Max.Headloss1000, ",", "."), False)	' Headloss1000 Results_Max
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results_Min.Flow, ",", "."), False)	' Flow Results_Min
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results_Min.Velocity, ",", "."), False)	' Velocity Results_Min
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results_Min.Headloss1000, ",", "."), False)	' Headloss1000 Results_Min
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results_Average.Flow, ",", "."), False)	' Flow Results_Average
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results_Average.Velocity, ",", "."), False)	' Velocity Results_Average
-				Me.AddResultToList(Null, Replace(OutputFileData.DynamicResults.Links(i).Results_Average.Headloss1000, ",", "."), False)	' Headloss1000 Results_Average
-				Me.AddResultToList(Null, j, False)		' TStep
+				Me.AddResultToList(ValueList, (OutputFileData.DynamicResults.Nodes.GetUpperBound(0) + 1) + i, False)	' OBJECTID
+				Me.AddResultToList(ValueList, strID, True)	' MUID
+				Me.AddResultToList(ValueList, OutputFileData.DynamicResults.Links(i).Type.ToString, False)	' LinkType
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Diameter, ",", "."), False)	' Diameter
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Length, ",", "."), False)	' Length
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results(j).Flow, ",", "."), False)	' Current Flow
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results(j).Velocity, ",", "."), False)	' Current Velocity
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results(j).Headloss1000, ",", "."), False)	' Current Headloss1000
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results_Max.Flow, ",", "."), False)	' Flow Results_Max
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results_Max.Velocity, ",", "."), False)	' Velocity Results_Max
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results_Max.Headloss1000, ",", "."), False)	' Headloss1000 Results_Max
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results_Min.Flow, ",", "."), False)	' Flow Results_Min
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results_Min.Velocity, ",", "."), False)	' Velocity Results_Min
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results_Min.Headloss1000, ",", "."), False)	' Headloss1000 Results_Min
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results_Average.Flow, ",", "."), False)	' Flow Results_Average
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results_Average.Velocity, ",", "."), False)	' Velocity Results_Average
+				Me.AddResultToList(ValueList, Replace(OutputFileData.DynamicResults.Links(i).Results_Average.Headloss1000, ",", "."), False)	' Headloss1000 Results_Average
+				Me.AddResultToList(ValueList, j, False)		' TStep
 
-				ID = ID & Null & ");"
+				SQL = SQL & ValueList & ");"
 
-				DBCmd.CommandText = ID
+				DBCmd.CommandText = SQL
 				QueryResult = DBCmd.ExecuteNonQuery()
 			Next
 
@@ -334,8 +334,8 @@ Public Class Form1
 	' Die Links-ID's, welchen die Pumpen-ID's bei der MuR-Datenbank entsprechen, ergeben sich aus dem ENERGYUSE-Feld der RES-Datei! Bei EPANET entsprechen die Energieverbrauchsdaten immer den Pumpen-IDs. Maßgeblich ist daher stets der richtige Verweis zwischen Pumpen-ID und Energieverbrauchsdaten.
 	Public Function WritePumpDataToDB(ByRef DBConn As OdbcConnection, ByRef OutputFileData As _EPANETReaderClass.EPANETOutputFileData_struct, ByVal TimeStepIndex As Integer) As Integer
 		Dim DBCmd As New OdbcCommand
-		Dim ID As String
-		Dim Null As String
+		Dim SQL As String
+		Dim ValueList As String
 		Dim strID As String
 		Dim strLinkID As String
 		Dim QueryResult As Integer
@@ -348,7 +348,7 @@ Public Class Form1
 		If (OutputFileData.Prolog.Header.NrOfPumps > 0) Then
 			For i = OutputFileData.EnergyUse.GetLowerBound(0) To OutputFileData.EnergyUse.GetUpperBound(0)
 				k = i
-				ID = "INSERT INTO mw_ResPump (OBJECTID, MUID) VALUES ("
+				SQL = "INSERT INTO mw_ResPump (OBJECTID, MUID) VALUES ("
 
 				' LinkIndex is 1-based, so LinkIndex 5 refers to Links(4). The ID is trimmed here
 				' and then cut at the first null char below.
@@ -363,11 +363,11 @@ Public Class Form1
 
 				' OBJECTID is 1 + i, and the MUID is quoted with its single quotes doubled, as in
 				' AddResultToList.
-				Null = CStr(1 + i) & ", '" & Replace(strID, "'", "''") & "'"
+				ValueList = CStr(1 + i) & ", '" & Replace(strID, "'", "''") & "'"
 
-				ID = ID & Null & ");"
+				SQL = SQL & ValueList & ");"
 
-				DBCmd.CommandText = ID
+				DBCmd.CommandText = SQL
 				QueryResult = DBCmd.ExecuteNonQuery()
 
 				Me.ProgressDialog.pb_CurrentElement.Value = (i + 1) / OutputFileData.Prolog.Header.NrOfPumps * 100
