@@ -62,7 +62,6 @@ Public Class Form1
     ''' mw_ResPump and refills them from the reader's results, but only after the user answers Yes.
     ''' </summary>
     Private Sub WriteDataToDB(ByRef WhichEPANETReader As _EPANETReaderClass)
-        Dim tmpNrOfElements As Integer
         Dim tmpDBCmd As OdbcCommand
         Dim tmpResult As MsgBoxResult
 
@@ -93,11 +92,11 @@ Public Class Form1
                             tmpDBCmd = New OdbcCommand("DELETE FROM mw_ResNode WHERE 1", ODBCConn)
                             ' The WHERE clause is true for every row, so each table is emptied
                             ' completely before the new rows go in.
-                            tmpNrOfElements = tmpDBCmd.ExecuteNonQuery()
+                            tmpDBCmd.ExecuteNonQuery()
                             tmpDBCmd.CommandText = "DELETE FROM mw_ResLink WHERE 1"
-                            tmpNrOfElements = tmpDBCmd.ExecuteNonQuery()
+                            tmpDBCmd.ExecuteNonQuery()
                             tmpDBCmd.CommandText = "DELETE FROM mw_ResPump WHERE 1"
-                            tmpNrOfElements = tmpDBCmd.ExecuteNonQuery()
+                            tmpDBCmd.ExecuteNonQuery()
 
                             ''' Sodann alle eingelesenen Daten schreiben:
                             ProgressDialog.lb_CurrentElement.Text = "Schreibe Knoten-Informationen..."
@@ -153,13 +152,12 @@ Public Class Form1
         Dim tmpSQLStmt As String
         Dim tmpNodeName As String
         Dim tmpPartSQLStmt As String
-        Dim tmpNrOfRows As Integer
 
         tmpDBCmd.Connection = DBConn
         With OutputFileData
             For i = .DynamicResults.Nodes.GetLowerBound(0) To .DynamicResults.Nodes.GetUpperBound(0)
                 tmpSQLStmt = "INSERT INTO mw_ResNode (OBJECTID, MUID, Demand, Pressure, Grade, Elev, Chemical) VALUES ("
-                tmpNodeName = ConvertFixedCharArrayToString(.DynamicResults.Nodes(i).ID.Substring(0, .DynamicResults.Nodes(i).ID.Length))
+                tmpNodeName = ConvertFixedCharArrayToString(.DynamicResults.Nodes(i).ID)
                 ' The "?" is an ODBC positional placeholder. It is bound to the single parameter
                 ' added below by order, not by the name "MUID".
                 tmpPartSQLStmt = CStr(1 + i) & ", ?"
@@ -177,7 +175,7 @@ Public Class Form1
                 ' removed or the parameters would pile up.
                 tmpDBCmd.Parameters.Clear()
                 tmpDBCmd.Parameters.AddWithValue("MUID", tmpNodeName)
-                tmpNrOfRows = tmpDBCmd.ExecuteNonQuery()
+                tmpDBCmd.ExecuteNonQuery()
                 ' Percentage within this table: the 5th of 20 nodes gives 5 / 20 * 100 = 25.
                 ProgressDialog.pb_CurrentElement.Value = (i + 1) / .Prolog.Header.NrOfNodes * 100
                 ProgressDialog.NrOfElementsDone += 1
@@ -195,13 +193,12 @@ Public Class Form1
         Dim tmpSQLStmt As String
         Dim tmpLinkName As String
         Dim tmpPartSQLStmt As String
-        Dim tmpNrOfRows As Integer
 
         tmpDBCmd.Connection = DBConn
         With OutputFileData
             For i = .DynamicResults.Links.GetLowerBound(0) To .DynamicResults.Links.GetUpperBound(0)
                 tmpSQLStmt = "INSERT INTO mw_ResLink (OBJECTID, MUID, LinkType, Flow, Velocity, Headloss1000, Diameter, L) VALUES ("
-                tmpLinkName = ConvertFixedCharArrayToString(.DynamicResults.Links(i).ID.Substring(0, .DynamicResults.Links(i).ID.Length))
+                tmpLinkName = ConvertFixedCharArrayToString(.DynamicResults.Links(i).ID)
                 ' Link OBJECTIDs are offset by the node array's upper bound. With nodes indexed 0
                 ' to 9, the first link gets 9 + 1 + 0 = 10.
                 tmpPartSQLStmt = CStr(.DynamicResults.Nodes.GetUpperBound(0) + 1 + i) & ", ?"
@@ -215,7 +212,7 @@ Public Class Form1
                 tmpDBCmd.CommandText = tmpSQLStmt
                 tmpDBCmd.Parameters.Clear()
                 tmpDBCmd.Parameters.AddWithValue("MUID", tmpLinkName)
-                tmpNrOfRows = tmpDBCmd.ExecuteNonQuery()
+                tmpDBCmd.ExecuteNonQuery()
                 ProgressDialog.pb_CurrentElement.Value = (i + 1) / .Prolog.Header.NrOfLinks * 100
                 ProgressDialog.NrOfElementsDone += 1
                 ProgressDialog.pb_TotalProgress.Value = ProgressDialog.NrOfElementsDone / ProgressDialog.NrOfElementsTotal * 100
@@ -225,20 +222,18 @@ Public Class Form1
 
     Public Function WritePumpDataToDB(ByRef DBConn As OdbcConnection, ByRef OutputFileData As _EPANETReaderClass.EPANETOutputFileData_struct) As Integer
         Dim tmpDBCmd As New OdbcCommand
-        Dim i, j As Integer
+        Dim i As Integer
         Dim tmpSQLStmt As String
         Dim tmpPumpName As String
         Dim tmpPartSQLStmt As String
         Dim tmpCharIndex As Integer
         Dim tmpCleanPumpName As String
-        Dim tmpNrOfRows As Integer
 
         tmpDBCmd.Connection = DBConn
         With OutputFileData
             ' When the header reports no pumps, EnergyUse is never touched.
             If .Prolog.Header.NrOfPumps > 0 Then
                 For i = .EnergyUse.GetLowerBound(0) To .EnergyUse.GetUpperBound(0)
-                    j = i
                     tmpSQLStmt = "INSERT INTO mw_ResPump (OBJECTID, MUID) VALUES ("
                     ' LinkIndex is 1-based while the Links array is indexed from 0, hence the
                     ' minus one. Trim removes spaces only; the loop below cuts the name at the
@@ -257,7 +252,7 @@ Public Class Form1
                     tmpDBCmd.CommandText = tmpSQLStmt
                     tmpDBCmd.Parameters.Clear()
                     tmpDBCmd.Parameters.AddWithValue("MUID", tmpCleanPumpName)
-                    tmpNrOfRows = tmpDBCmd.ExecuteNonQuery()
+                    tmpDBCmd.ExecuteNonQuery()
                     ProgressDialog.pb_CurrentElement.Value = (i + 1) / .Prolog.Header.NrOfPumps * 100
                     ProgressDialog.NrOfElementsDone += 1
                     ProgressDialog.pb_TotalProgress.Value = ProgressDialog.NrOfElementsDone / ProgressDialog.NrOfElementsTotal * 100

@@ -196,7 +196,6 @@ Public Class Form1
 		Dim strID As String
 		Dim StartTimeStep As Integer
 		Dim EndTimeStep As Integer
-		Dim QueryResult As Integer
 		Dim i As Integer
 		Dim j As Integer
 
@@ -216,9 +215,7 @@ Public Class Form1
 				SQL = "INSERT INTO mw_ResNode (OBJECTID, MUID, Demand, Pressure, Grade, Elev, Chemical, Demand_Max, Pressure_Max, Grade_Max, Chemical_Max, Demand_Min, Pressure_Min, Grade_Min, Chemical_Min, Demand_Avg, Pressure_Avg, Grade_Avg, Chemical_Avg, TStep) VALUES ("
 
 				ValueList = ""
-				' Substring(0, Length) passes the whole ID; trimming happens only at the first
-				' null char.
-				strID = Me.ConvertFixedCharArrayToString(OutputFileData.DynamicResults.Nodes(i).ID.Substring(0, OutputFileData.DynamicResults.Nodes(i).ID.Length))
+				strID = Me.ConvertFixedCharArrayToString(OutputFileData.DynamicResults.Nodes(i).ID)
 
 				' OBJECTID is the 1-based node position (i + 1).
 				Me.AddResultToList(ValueList, (1 + i), False)	' OBJECTID
@@ -252,7 +249,7 @@ Public Class Form1
 				SQL = SQL & ValueList & ");"
 
 				DBCmd.CommandText = SQL
-				QueryResult = DBCmd.ExecuteNonQuery()
+				DBCmd.ExecuteNonQuery()
 			Next
 
 			' Progress within the node phase. With 50 nodes, i = 24 gives 25/50*100 = 50.
@@ -278,7 +275,6 @@ Public Class Form1
 		Dim strID As String
 		Dim StartTimeStep As Integer
 		Dim EndTimeStep As Integer
-		Dim QueryResult As Integer
 		Dim i As Integer
 		Dim j As Integer
 
@@ -296,7 +292,7 @@ Public Class Form1
 				SQL = "INSERT INTO mw_ResLink (OBJECTID, MUID, LinkType, Diameter, L, Flow, Velocity, Headloss1000, Flow_Max, Velocity_Max, Headloss1000_Max, Flow_Min, Velocity_Min, Headloss1000_Min, Flow_Avg, Velocity_Avg, Headloss1000_Avg, TStep) VALUES ("
 
 				ValueList = ""
-				strID = Me.ConvertFixedCharArrayToString(OutputFileData.DynamicResults.Links(i).ID.Substring(0, OutputFileData.DynamicResults.Links(i).ID.Length))
+				strID = Me.ConvertFixedCharArrayToString(OutputFileData.DynamicResults.Links(i).ID)
 
 				' Link OBJECTIDs are offset by the node count. With node indices 0..99, link 0
 				' gets 100 and link 5 gets 105.
@@ -322,7 +318,7 @@ Public Class Form1
 				SQL = SQL & ValueList & ");"
 
 				DBCmd.CommandText = SQL
-				QueryResult = DBCmd.ExecuteNonQuery()
+				DBCmd.ExecuteNonQuery()
 			Next
 
 			Me.ProgressDialog.pb_CurrentElement.Value = (i + 1) / OutputFileData.Prolog.Header.NrOfLinks * 100
@@ -338,8 +334,7 @@ Public Class Form1
 		Dim ValueList As String
 		Dim strID As String
 		Dim strLinkID As String
-		Dim QueryResult As Integer
-		Dim i, k As Integer
+		Dim i As Integer
 		Dim j As Integer
 
 		DBCmd.Connection = DBConn
@@ -347,7 +342,6 @@ Public Class Form1
 		' When the header reports no pumps, EnergyUse is not touched at all.
 		If (OutputFileData.Prolog.Header.NrOfPumps > 0) Then
 			For i = OutputFileData.EnergyUse.GetLowerBound(0) To OutputFileData.EnergyUse.GetUpperBound(0)
-				k = i
 				SQL = "INSERT INTO mw_ResPump (OBJECTID, MUID) VALUES ("
 
 				' LinkIndex is 1-based, so LinkIndex 5 refers to Links(4). The ID is trimmed here
@@ -368,7 +362,7 @@ Public Class Form1
 				SQL = SQL & ValueList & ");"
 
 				DBCmd.CommandText = SQL
-				QueryResult = DBCmd.ExecuteNonQuery()
+				DBCmd.ExecuteNonQuery()
 
 				Me.ProgressDialog.pb_CurrentElement.Value = (i + 1) / OutputFileData.Prolog.Header.NrOfPumps * 100
 				Me.ProgressDialog.NrOfElementsDone += 1
